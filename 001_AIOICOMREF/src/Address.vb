@@ -1,10 +1,8 @@
 ''' <summary>
-''' The class GUID is repeated in the Guid attribute below. Existing COM clients bind to these
+''' ComClass below carries the class, interface and events GUIDs. Existing COM clients bind to these
 ''' identifiers, so changing any of the three breaks them.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass("4d4019f7-02bf-4b49-b77c-07c9e2951eba", "9475d9ec-afe0-444f-98e8-8374e4ce3898", "161852da-d650-4cc7-9833-7ce4d326903a")> _
-<System.Runtime.InteropServices.Guid("4d4019f7-02bf-4b49-b77c-07c9e2951eba")>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 Public Class Address
     Implements AIOnlineOrdering.DTO.IAddress
 

@@ -1,8 +1,6 @@
 Imports AIOnlineOrdering
 Imports AIOnlineOrdering.DTO
 
-<System.Runtime.InteropServices.Guid("37466828-6f7f-4e89-926f-4fcc20d00b69")>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 <Microsoft.VisualBasic.ComClass("37466828-6f7f-4e89-926f-4fcc20d00b69", "53b4ff6f-4453-4c23-b941-5e894ec7a62d", "54a7ade4-c2ea-4e05-b487-7626b4efe2e3")>
 Public Class InventoryItem
     Implements AIOnlineOrdering.DTO.IInventory, IExportItem

@@ -2,8 +2,6 @@ Imports AIOnlineOrdering
 Imports AIOnlineOrdering.DTO
 
 <Microsoft.VisualBasic.ComClass("fe4c4b23-b081-4e53-b972-0d79774e8374", "e954964b-06a2-4654-b502-4b285b5880de", "0a35d105-be2a-490f-9bf6-9d6dbf3d9ff3")>
-<System.Runtime.InteropServices.Guid("fe4c4b23-b081-4e53-b972-0d79774e8374")>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 Public Class LabourItem
     Implements ILabour, IExportItem
 

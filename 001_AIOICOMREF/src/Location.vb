@@ -1,9 +1,7 @@
 Imports AIOnlineOrdering
 Imports AIOnlineOrdering.DTO
 
-<System.Runtime.InteropServices.Guid("d2dfb29d-0285-48f8-bde6-98ad3181ea31")>
 <Microsoft.VisualBasic.ComClass("d2dfb29d-0285-48f8-bde6-98ad3181ea31", "67ed0a8f-c861-4c63-a137-2d4b3d89ed43", "55895e3c-77df-4e0d-acd8-7b51ea85c991")>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 Public Class Location
     Implements ILocation, IExportItem
 

@@ -1,8 +1,6 @@
 Imports AIOnlineOrdering.DTO
 
-<System.Runtime.InteropServices.Guid("ed4d7240-464d-4631-b9a9-892f01dba183")>
 <Microsoft.VisualBasic.ComClass("ed4d7240-464d-4631-b9a9-892f01dba183", "898891a7-c6b4-48e5-b5e3-f5a88cf6c71c", "c822fa7c-d03b-4dae-80c6-a4dc1cca7f9e")>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 Public Class ShopInfo
     Implements IShopInfo
 

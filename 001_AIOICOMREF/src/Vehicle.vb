@@ -1,7 +1,6 @@
 Imports AIOnlineOrdering.DTO
 
 <Microsoft.VisualBasic.ComClass()>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
 Public Class Vehicle
     Implements IVehicle
 
