@@ -349,7 +349,7 @@ Public Class Integration
     End Function
 
     Private Sub HUBViewController_CloseIntegrationCatalogClick() Handles HUBViewController.CloseIntegrationCatalogClick
-
+        CloseCatalog()
     End Sub
 
     Private Sub HUBViewController_ExportLabourToRepairOrder(ByVal items As COMAI.ExportItems) Handles HUBViewController.ExportLabourToRepairOrder
