@@ -132,7 +132,7 @@ Public Class SupplierIntegration
                                    OnSettingsChanged(New SettingsChangedEventArgs With {.Settings = _request.Encoding.Encode(_request.Settings)})
                                    window.Close()
                                End Sub
-        Dim layout As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .AutoSize = True}
+        Dim layout As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .AutoSize = True}
         layout.Controls.AddRange(New Control() {New Label With {.Text = "Account"}, account, New Label With {.Text = "Branch"}, branch, save})
         window.Controls.Add(layout)
         window.Show()

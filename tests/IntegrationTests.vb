@@ -120,7 +120,7 @@ Public Class IntegrationTests
         Find(Of Button)(hub, "btnStockCheck").PerformClick()
 
         Assert.Equal(1, shopAsked)
-        Assert.Equal({"Part|BP-1001|Front brake pad set|1|Found|MAIN: 6||"}, Rows(hub))
+        Assert.Equal({"Part|BP-1001|Front brake pad set|1|Found|MAIN: 6||", "Labour||Replace front brake pads|1.2||||96.00"}, Rows(hub))
     End Sub
 
     <Fact>

@@ -52,7 +52,7 @@ Public Class HUBViewController
 
     Public Sub ExportFromIntegration(ByVal items As ExportItems) Implements IHUBViewController.ExportFromIntegration
         _items = items
-        _view.ShowItems(_items)
+        ShowResults(_items.OfType(Of IInventory)(), "")
     End Sub
 
     Public Sub PlaceOrder(ByVal request As AIOICOM_REF.PlaceOrderRequest) Implements IHUBViewController.PlaceOrder
@@ -92,7 +92,7 @@ Public Class HUBViewController
         request.Items.AddRange(_items.OfType(Of IInventory)())
         Dim response As StockCheckResponse = Nothing
         RaiseEvent PlaceStockCheck(request, response)
-        _view.ShowItems(response.Items)
+        ShowResults(response.Items, "")
     End Sub
 
     ''' <summary>
@@ -110,8 +110,15 @@ Public Class HUBViewController
         End If
         Dim response As PlaceOrderResponse = Nothing
         RaiseEvent PlaceOrderRequest(request, response)
-        _view.ShowItems(response.Items)
-        _view.lblMessage.Text = response.Message
+        ShowResults(response.Items, response.Message)
+    End Sub
+
+    ''' <summary>
+    ''' Lists the parts as the provider answered for them, the labour lines kept below them.
+    ''' </summary>
+    Private Sub ShowResults(ByVal parts As IEnumerable(Of IInventory), ByVal message As String)
+        _view.ShowItems(parts.Cast(Of Object)().Concat(_items.OfType(Of ILabour)()))
+        _view.lblMessage.Text = message
     End Sub
 
 End Class
