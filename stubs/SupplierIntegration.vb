@@ -64,8 +64,8 @@ Public Class SupplierIntegration
     End Sub
 
     ''' <summary>
-    ''' Each part is looked up: Found with its locations and quantities (Location is the branch's
-    ''' when it stocks the part), else NotFound with a message.
+    ''' Each part is looked up: Found with its locations and quantities (Location is the settings'
+    ''' branch when the part lists it, else its first location), else NotFound with a message.
     ''' </summary>
     Public Overrides Function StockCheck(ByVal request As StockCheckRequest) As StockCheckResponse
         For Each item As IInventory In request.Items
