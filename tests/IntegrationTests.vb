@@ -173,4 +173,21 @@ Public Class IntegrationTests
         Assert.NotSame(hub, OpenForm(Of HUBView)())
     End Sub
 
+    <Fact>
+    Public Sub AfterTheUserClosesTheHUBTheProviderIsLoadedAgainWithItsSettings()
+        Dim integration = NewIntegration()
+        integration.ShowSettings()
+        Find(Of TextBox)(OpenForm(Of Form)("SupplierSettings"), "txtAccount").Text = "A-17"
+        Find(Of Button)(OpenForm(Of Form)("SupplierSettings"), "btnSave").PerformClick()
+        integration.ShowCatalog()
+
+        OpenForm(Of HUBView)().Close()
+        integration.StockCheck(New COMAI.PlaceStockCheckRequest)
+        integration.ShowSettings()
+        integration.ShowCatalog()
+
+        Assert.Equal("A-17", Find(Of TextBox)(OpenForm(Of Form)("SupplierSettings"), "txtAccount").Text)
+        Assert.False(OpenForm(Of HUBView)().IsDisposed)
+    End Sub
+
 End Class

@@ -5,7 +5,7 @@ Public Class ShopInfo
     Implements IShopInfo
 
     ''' <summary>
-    ''' Every string except Fax is set to an empty string so a script reading a field gets text
+    ''' Every string is set to an empty string so a script reading a field gets text
     ''' rather than Nothing. Calling this again replaces Address and discards earlier values.
     ''' </summary>
     Sub InitShopInfo()
@@ -17,6 +17,7 @@ Public Class ShopInfo
         Me.Address.Street = ""
         Me.CompanyName = ""
         Me.Email = ""
+        Me.Fax = ""
         Me.FirstName = ""
         Me.LastName = ""
         Me.MiddleInital = ""

@@ -102,6 +102,8 @@ Public Class Integration
         If HUBViewController Is Nothing Then
             HUBViewController = New HUBCatalogViewer.HUBViewController
         End If
+        ' The user closing the HUB drops the provider too, so it is loaded again with the HUB.
+        If AIIntegration Is Nothing Then init(_settings)
         If Not owner Is Nothing Then
             ' The owner is taken as a numeric window handle from the COM caller. It is wrapped so
             ' the viewer can use it as an IWin32Window owner.
@@ -143,8 +145,7 @@ Public Class Integration
             End If
         End With
 
-        ' AIIntegration is set by Create and cleared when the user closes the HUB. After that,
-        ' Create must run again before this call.
+        ' AIIntegration is set by Create, and by InitHUB again after the user closed the HUB.
         AIIntegration.ShowCatalog(request)
     End Sub
 
@@ -182,7 +183,8 @@ Public Class Integration
     Public Function StockCheck(ByVal PlaceStockCheckRequest As COMAI.PlaceStockCheckRequest) As COMAI.PlaceStockCheckResponse
         Dim ORresp As message.StockCheckResponse = Nothing
 
-        ' Call item stock check from our AI Integration DLL
+        ' Call item stock check from our AI Integration DLL, loaded again if the user closed the HUB
+        If AIIntegration Is Nothing Then init(_settings)
         ORresp = AIIntegration.StockCheck(PlaceStockCheckRequest.ToDTOStockCheckRequest())
 
         ' The DTO response is converted back so COM callers only see COM types.
@@ -228,7 +230,8 @@ Public Class Integration
 
         Try
 
-            ' show settings
+            ' show settings, with the provider loaded again if the user closed the HUB
+            If AIIntegration Is Nothing Then init(_settings)
             AIIntegration.ShowSettings()
 
         Catch ex As Exception
@@ -307,8 +310,10 @@ Public Class Integration
     ''' <param name="e">The event arguments</param>
     ''' <remarks></remarks>
     Private Sub AIIntegration_SettingsChanged(ByVal sender As Object, ByVal e As AICOM.Events.SettingsChangedEventArgs) Handles AIIntegration.SettingsChanged
-        ' The settings reach the host as a string, a form every COM client can receive.
-        RaiseEvent SettingsChanged(SettingsToString(e.Settings))
+        ' The settings reach the host as a string, a form every COM client can receive. They are
+        ' kept in _settings too, so a provider loaded again after the HUB closes starts from them.
+        _settings.Value = SettingsToString(e.Settings)
+        RaiseEvent SettingsChanged(_settings.Value)
     End Sub
     ''' <summary>
     ''' get a inventory from the com t of the DataMapping
@@ -331,7 +336,7 @@ Public Class Integration
     Private Sub HUBViewController_CloseHUB() Handles HUBViewController.CloseHUB
         HUBViewController = Nothing
         ' _settings, _vehicle and _shopinfo are kept here. Only the viewer and the provider are
-        ' dropped.
+        ' dropped; the next InitHUB, StockCheck or ShowSettings loads the provider again.
         AIIntegration = Nothing
     End Sub
     Private Function GetShopInfo() As COMAI.ShopInfo
