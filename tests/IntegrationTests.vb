@@ -177,8 +177,9 @@ Public Class IntegrationTests
     Public Sub AfterTheUserClosesTheHUBTheProviderIsLoadedAgainWithItsSettings()
         Dim integration = NewIntegration()
         integration.ShowSettings()
-        Find(Of TextBox)(OpenForm(Of Form)("SupplierSettings"), "txtAccount").Text = "A-17"
-        Find(Of Button)(OpenForm(Of Form)("SupplierSettings"), "btnSave").PerformClick()
+        Dim settings = OpenForm(Of Form)("SupplierSettings")
+        Find(Of TextBox)(settings, "txtAccount").Text = "A-17"
+        Find(Of Button)(settings, "btnSave").PerformClick()
         integration.ShowCatalog()
 
         OpenForm(Of HUBView)().Close()
