@@ -96,7 +96,7 @@ Public Class Integration
     ''' <param name="InitMod">The Mod View</param>
     ''' <param name="owner">An Iwin32Window Owner</param>
     ''' <remarks></remarks>
-    Private Sub InitHUB(ByVal InitMod As HubCatalogViewer.HUBView.eViewMod, Optional ByVal owner As Object = Nothing)
+    Private Sub InitHUB(ByVal InitMod As HUBCatalogViewer.HUBView.eViewMod, Optional ByVal owner As Object = Nothing)
         ' The controller is created lazily and reused until CloseCatalog or the user closing the
         ' HUB sets it back to Nothing.
         If HUBViewController Is Nothing Then
@@ -122,7 +122,7 @@ Public Class Integration
     ''' <remarks></remarks>
     Public Sub ShowCatalog(Optional ByVal owner As Object = Nothing)
 
-        InitHUB(HubCatalogViewer.HUBView.eViewMod.Default, owner)
+        InitHUB(HUBCatalogViewer.HUBView.eViewMod.Default, owner)
         Dim request As message.ShowCatalogRequest
         If Not _vehicle Is Nothing Then
             ' With a vehicle, the catalog request is built for that vehicle. Without one, it
@@ -197,7 +197,7 @@ Public Class Integration
     ''' <param name="orderrequest">PlaceOrderRequest contains all information to place an order</param>
     ''' <remarks></remarks>
     Public Sub PlaceOrder(ByVal orderrequest As COMAI.PlaceOrderRequest, Optional ByVal owner As Object = Nothing)
-        InitHUB(HubCatalogViewer.HUBView.eViewMod.ShowOrder, owner)
+        InitHUB(HUBCatalogViewer.HUBView.eViewMod.ShowOrder, owner)
         With orderrequest
             ' These are cached so that later stock check and order events from the HUB reuse this
             ' vehicle and shop.
@@ -299,7 +299,7 @@ Public Class Integration
     Private Sub AIIntegration_Export(ByVal sender As Object, ByVal e As AICOM.Events.ExportEventArgs) Handles AIIntegration.Export
         ' An export can arrive after the HUB was closed. InitHUB reopens it without an owner
         ' window.
-        InitHUB(HubCatalogViewer.HUBView.eViewMod.Default)
+        InitHUB(HUBCatalogViewer.HUBView.eViewMod.Default)
         Dim exportItems As COMAI.ExportItems = DataMappingController.exportToCOM(e.Cart)
         HUBViewController.ExportFromIntegration(exportItems)
     End Sub
