@@ -181,14 +181,11 @@ Public Class Integration
     ''' <returns>A COM PlaceStockCheckResponse</returns>
     ''' <remarks></remarks>
     Public Function StockCheck(ByVal PlaceStockCheckRequest As COMAI.PlaceStockCheckRequest) As COMAI.PlaceStockCheckResponse
-        Dim ORresp As message.StockCheckResponse = Nothing
-
         ' Call item stock check from our AI Integration DLL, loaded again if the user closed the HUB
         If AIIntegration Is Nothing Then init(_settings)
-        ORresp = AIIntegration.StockCheck(PlaceStockCheckRequest.ToDTOStockCheckRequest())
 
         ' The DTO response is converted back so COM callers only see COM types.
-        Return ORresp.ToCOMStockCheckResponse()
+        Return AIIntegration.StockCheck(PlaceStockCheckRequest.ToDTOStockCheckRequest()).ToCOMStockCheckResponse()
     End Function
 
     ''' <summary>
@@ -236,7 +233,7 @@ Public Class Integration
 
         Catch ex As Exception
             ' Errors are shown to the user instead of being passed back to the COM caller.
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
