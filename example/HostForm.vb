@@ -57,8 +57,8 @@ Public Class HostForm
     Private Function Parts() As COMAI.ExportItems
         Dim items As New COMAI.ExportItems
         For Each line As String In txtParts.Lines.Where(Function(l) l.Trim() <> "")
-            Dim f As String() = line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-            items.Add(New COMAI.InventoryItem With {.PartNumber = f(0), .QuantityRequested = If(f.Length > 1, f(1), "1")})
+            Dim fields As String() = line.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            items.Add(New COMAI.InventoryItem With {.PartNumber = fields(0), .QuantityRequested = If(fields.Length > 1, fields(1), "1")})
         Next
         Return items
     End Function

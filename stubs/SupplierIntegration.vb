@@ -20,13 +20,13 @@ Public Class SupplierIntegration
         _request = request
         Using reader As New StreamReader(GetType(SupplierIntegration).Assembly.GetManifestResourceStream("SupplierIntegrationStub.Catalog.txt"))
             Do While reader.Peek() >= 0
-                Dim f As String() = reader.ReadLine().Split("|"c)
-                If f(0) = "P" Then
-                    _parts.Add(f(1), New COMAI.InventoryItem With {.PartNumber = f(1), .ManufacturerLineCode = f(2), .Manufacturer = f(3), .Description = f(4),
-                        .UnitCost = f(5), .UnitList = f(6), .UnitCore = f(7), .QuantityRequested = "1",
-                        .AlternateLocations = f(8).Split(","c).Select(Function(l) NewLocation(l.Split(":"c)(0), l.Split(":"c)(1))).ToList()})
+                Dim fields As String() = reader.ReadLine().Split("|"c)
+                If fields(0) = "P" Then
+                    _parts.Add(fields(1), New COMAI.InventoryItem With {.PartNumber = fields(1), .ManufacturerLineCode = fields(2), .Manufacturer = fields(3), .Description = fields(4),
+                        .UnitCost = fields(5), .UnitList = fields(6), .UnitCore = fields(7), .QuantityRequested = "1",
+                        .AlternateLocations = fields(8).Split(","c).Select(Function(l) NewLocation(l.Split(":"c)(0), l.Split(":"c)(1))).ToList()})
                 Else
-                    _labour.Add(New COMAI.LabourItem With {.Description = f(1), .Hours = f(2), .Price = f(3), .Skill = f(4), .Qty = "1"})
+                    _labour.Add(New COMAI.LabourItem With {.Description = fields(1), .Hours = fields(2), .Price = fields(3), .Skill = fields(4), .Qty = "1"})
                 End If
             Loop
         End Using
