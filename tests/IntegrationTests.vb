@@ -4,8 +4,9 @@ Imports HUBCatalogViewer
 Imports Xunit
 
 ''' <summary>
-''' Each job through a new Integration as a host uses it, with the stub provider; the host's answers
-''' come from handlers on Integration's events. The windows are found and pressed as a user would.
+''' Each of Integration's tasks, run through a new Integration as a host uses it, with the stub
+''' provider; the host's answers come from handlers on Integration's events. The windows are found
+''' and pressed as a user would.
 ''' </summary>
 Public Class IntegrationTests
     Implements IDisposable
